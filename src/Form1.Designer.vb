@@ -49,7 +49,7 @@ Partial Class Form1
         'Browse
         '
         Me.Browse.RootFolder = System.Environment.SpecialFolder.ProgramFiles
-        Me.Browse.SelectedPath = "%ProgramFiles%\Codemasters\Colin McRae Rally 2005"
+        Me.Browse.SelectedPath = System.Environment.ExpandEnvironmentVariables("%ProgramFiles%\Codemasters\Colin McRae Rally 2005")
         Me.Browse.ShowNewFolderButton = False
         '
         'Pfad

@@ -27,7 +27,7 @@ Public Class Form1
         Dim Result As DialogResult = Browse.ShowDialog
         If Result = DialogResult.OK Then
             Pfad.Text = Browse.SelectedPath
-            ' The path is joined directly with "data\Strings\", so it must end in a backslash.
+            ' The path field shows a folder ending in a backslash, as Form1_Load sets it.
             If Not Pfad.Text.EndsWith("\") Then Pfad.Text &= "\"
         End If
     End Sub
@@ -41,7 +41,7 @@ Public Class Form1
         Dim rename_deutsch As String
         Dim rename_englisch As String
         Dim path As String
-        path = Pfad.Text.Replace("""", "") & "data\Strings\"
+        path = Pfad.Text.Replace("""", "").TrimEnd("\"c) & "\data\Strings\"
         ' Old backups are deleted first because cmd's ren fails when the target name already
         ' exists.
         delete_englisch = "/C del """ & path & "Whole_G.Lng.backup"""
@@ -60,8 +60,8 @@ Public Class Form1
         Dim ok As Boolean
         Try
             ' FileMode.Open throws if Whole_G.Lng is missing, which leads to the catch asking
-            ' whether to switch anyway.
-            Dim filestream As New FileStream(filename, FileMode.Open)
+            ' whether to switch anyway. Reading alone also works on a read-only file.
+            Dim filestream As New FileStream(filename, FileMode.Open, FileAccess.Read)
             Dim streamreader As New StreamReader(filestream)
             ' Lines are joined without separators. InStr on the result counts any nonzero position
             ' as found.
@@ -86,16 +86,18 @@ Public Class Form1
         'Datei Löschen
         Try
             ' Each step waits for cmd to exit, because ren needs del done and copy needs ren done.
-            ' Only a failure to start cmd throws here. A failing del or ren inside cmd is not
-            ' reported.
+            ' A failing del inside cmd is not reported, as there are no backups to delete on first
+            ' use. A failing ren or copy throws, so no success is shown for files that weren't swapped.
             Process = Process.Start("cmd", delete_deutsch) 'Backup zumindest - wird aber nur beim Deutschen gebraucht, weil das Englische backup mein backup :(
             Process.WaitForExit()
             Process = Process.Start("cmd", delete_englisch)
             Process.WaitForExit()
             Process = Process.Start("cmd", rename_deutsch)
             Process.WaitForExit()
+            If Process.ExitCode <> 0 Then Throw New IOException
             Process = Process.Start("cmd", rename_englisch)
             Process.WaitForExit()
+            If Process.ExitCode <> 0 Then Throw New IOException
         Catch ex As Exception
             If ok = False Then
                 If MsgBox("Konnte kein Backup machen." & vbNewLine & "Wollen Sie trotzdem zu Deutsch wechseln?", MsgBoxStyle.YesNo, "Fehler") = MsgBoxResult.No Then Exit Sub
@@ -108,8 +110,10 @@ Public Class Form1
         Try
             Process = Process.Start("cmd", copy_deutsch)
             Process.WaitForExit()
+            If Process.ExitCode <> 0 Then Throw New IOException
             Process = Process.Start("cmd", copy_englisch)
             Process.WaitForExit()
+            If Process.ExitCode <> 0 Then Throw New IOException
         Catch ex As Exception
             MsgBox("wechseln der Sprache nicht möglich :(", MsgBoxStyle.Critical)
             restore()
@@ -129,22 +133,25 @@ Public Class Form1
         restore()
     End Sub
     ''' <summary>
-    ''' Deletes the live files before renaming the backups back, so both .backup files must exist
-    ''' for the files to come back.
+    ''' Deletes a live file only where its .backup file exists, then renames the backups back.
     ''' </summary>
     Private Function restore()
         'RESTORE
         Dim Process As Process
         Dim path, rename_deutsch, delete_deutsch, rename_englisch, delete_englisch As String
-        path = Pfad.Text.Replace("""", "") & "data\Strings\"
+        path = Pfad.Text.Replace("""", "").TrimEnd("\"c) & "\data\Strings\"
         delete_deutsch = "/C del """ & path & "Whole_G.Lng"""
         delete_englisch = "/C del """ & path & "Whole_E.Lng"""
         rename_deutsch = "/C ren """ & path & "Whole_G.Lng.backup"" ""Whole_G.Lng"""
         rename_englisch = "/C ren """ & path & "Whole_E.Lng.backup"" ""Whole_E.Lng"""
-        Process = Process.Start("cmd", delete_deutsch)
-        Process.WaitForExit()
-        Process = Process.Start("cmd", delete_englisch)
-        Process.WaitForExit()
+        If File.Exists(path & "Whole_G.Lng.backup") Then
+            Process = Process.Start("cmd", delete_deutsch)
+            Process.WaitForExit()
+        End If
+        If File.Exists(path & "Whole_E.Lng.backup") Then
+            Process = Process.Start("cmd", delete_englisch)
+            Process.WaitForExit()
+        End If
         Process = Process.Start("cmd", rename_deutsch)
         Process.WaitForExit()
         Process = Process.Start("cmd", rename_englisch)
@@ -152,7 +159,7 @@ Public Class Form1
     End Function
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Ends in a backslash for the same reason as in Durchsuchen_Click.
+        ' Ends in a backslash, as the path field shows a folder.
         Me.Pfad.Text = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ProgramFiles) & "\Codemasters\Colin McRae Rally 2005\"
     End Sub
 

@@ -113,6 +113,9 @@ Public Class Form1Tests
     Public Sub RestoreBackup_BringsBackTheFilesFromBeforeTheSwitch()
         Lng("Bitte speichern", "Please save")
         Dim f As Form1 = Shown(game)
+        ' With no backups yet, restore keeps the language files.
+        f.Button2.PerformClick()
+        Assert.Equal("Whole_E.Lng=Please save | Whole_G.Lng=Bitte speichern", State())
         Answer(AddressOf f.Button1.PerformClick, DialogResult.Yes, DialogResult.OK)
         Using again = Shown(game)
             Assert.Empty(Answer(AddressOf again.Button2.PerformClick))
