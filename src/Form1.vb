@@ -57,7 +57,7 @@ Public Class Form1
         'Starte Daten
 
         filename = path & "Whole_G.Lng"
-        Dim ok As Boolean
+        Dim zu_englisch As Boolean
         Try
             ' FileMode.Open throws if Whole_G.Lng is missing, which leads to the catch asking
             ' whether to switch anyway. Reading alone also works on a read-only file.
@@ -71,16 +71,16 @@ Public Class Form1
             streamreader.Close()
             'Hier wir es geprüft, ob die Datei schon verändert worden ist :)
             If InStr(ausgabe, "speichern") Then
-                ok = False
+                zu_englisch = False
                 'Verändert -> Wieder rück-verändern (falls der aber falsch erkannt wurde!)
                 If MsgBox("Wollen Sie wirklich zu Deutsch wechseln?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
             Else
-                ok = True
+                zu_englisch = True
                 If MsgBox("Wollen Sie wirklich zu Englisch wechseln?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
             End If
         Catch ex As Exception
             'File nicht gefunden (wo Sie reinschreibt haben stimmt ja nicht!!)
-            If MsgBox("Konnte nicht feststellen, ob die Dateien schon ausgetauscht sind." & vbNewLine & "Höchstwahrscheinlich haben Sie den falschen Ordner angegeben!" & vbNewLine & "Wollen Sie trotzdem wechseln?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ok = False Else Exit Sub
+            If MsgBox("Konnte nicht feststellen, ob die Dateien schon ausgetauscht sind." & vbNewLine & "Höchstwahrscheinlich haben Sie den falschen Ordner angegeben!" & vbNewLine & "Wollen Sie trotzdem wechseln?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then zu_englisch = False Else Exit Sub
         End Try
 
         'Datei Löschen
@@ -99,7 +99,7 @@ Public Class Form1
             Process.WaitForExit()
             If Process.ExitCode <> 0 Then Throw New IOException
         Catch ex As Exception
-            If ok = False Then
+            If zu_englisch = False Then
                 If MsgBox("Konnte kein Backup machen." & vbNewLine & "Wollen Sie trotzdem zu Deutsch wechseln?", MsgBoxStyle.YesNo, "Fehler") = MsgBoxResult.No Then Exit Sub
             Else
                 If MsgBox("Konnte kein Backup machen." & vbNewLine & "Wollen Sie trotzdem zu Englisch wechseln?", MsgBoxStyle.YesNo, "Fehler") = MsgBoxResult.No Then Exit Sub
@@ -120,7 +120,7 @@ Public Class Form1
             Exit Sub
         End Try
 
-        If ok = False Then
+        If zu_englisch = False Then
             MsgBox("Viel Spaß mit Ihrem deutschen CMR2005!")
         Else
             MsgBox("Viel Spaß mit Ihrem englischem CMR2005!")
