@@ -44,8 +44,8 @@ Public Class Form1
         path = Pfad.Text.Replace("""", "").TrimEnd("\"c) & "\data\Strings\"
         ' Old backups are deleted first because cmd's ren fails when the target name already
         ' exists.
-        delete_englisch = "/C del """ & path & "Whole_G.Lng.backup"""
-        delete_deutsch = "/C del """ & path & "Whole_E.Lng.backup"""
+        delete_deutsch = "/C del """ & path & "Whole_G.Lng.backup"""
+        delete_englisch = "/C del """ & path & "Whole_E.Lng.backup"""
         rename_deutsch = "/C ren """ & path & "Whole_G.Lng"" ""Whole_G.Lng.backup"""
         rename_englisch = "/C ren """ & path & "Whole_E.Lng"" ""Whole_E.Lng.backup"""
         ' Each copy reads the other language's backup. Whole_E.Lng gets the former German text,
@@ -88,9 +88,9 @@ Public Class Form1
             ' Each step waits for cmd to exit, because ren needs del done and copy needs ren done.
             ' A failing del inside cmd is not reported, as there are no backups to delete on first
             ' use. A failing ren or copy throws, so no success is shown for files that weren't swapped.
-            Process = Process.Start("cmd", delete_deutsch) 'Backup zumindest - wird aber nur beim Deutschen gebraucht, weil das Englische backup mein backup :(
+            Process = Process.Start("cmd", delete_englisch) 'Backup zumindest - wird aber nur beim Deutschen gebraucht, weil das Englische backup mein backup :(
             Process.WaitForExit()
-            Process = Process.Start("cmd", delete_englisch)
+            Process = Process.Start("cmd", delete_deutsch)
             Process.WaitForExit()
             Process = Process.Start("cmd", rename_deutsch)
             Process.WaitForExit()
