@@ -135,7 +135,7 @@ Public Class Form1
     ''' <summary>
     ''' Deletes a live file only where its .backup file exists, then renames the backups back.
     ''' </summary>
-    Private Function restore()
+    Private Sub restore()
         'RESTORE
         Dim Process As Process
         Dim path, rename_deutsch, delete_deutsch, rename_englisch, delete_englisch As String
@@ -156,7 +156,7 @@ Public Class Form1
         Process.WaitForExit()
         Process = Process.Start("cmd", rename_englisch)
         Process.WaitForExit()
-    End Function
+    End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Ends in a backslash, as the path field shows a folder.
