@@ -24,8 +24,7 @@ Public Class Form1
     Private Sub Durchsuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Durchsuchen.Click
         ' Mono on Linux has no Program Files folder; the dialog then opens at the computer's root.
         If Environment.GetFolderPath(Browse.RootFolder) = "" Then Browse.RootFolder = Environment.SpecialFolder.MyComputer
-        Dim Result As DialogResult = Browse.ShowDialog
-        If Result = DialogResult.OK Then
+        If Browse.ShowDialog = DialogResult.OK Then
             Pfad.Text = Browse.SelectedPath
             ' The path field shows a folder ending in a backslash, as Form1_Load sets it.
             If Not Pfad.Text.EndsWith("\") Then Pfad.Text &= "\"
